@@ -1,0 +1,26 @@
+Partial Class AboutBox
+    Inherits System.Windows.Forms.Form
+
+    Private components As System.ComponentModel.Container
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not components Is Nothing Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Protected WithEvents btnSysInfo As System.Windows.Forms.Button
+    Private WithEvents lblApplicationInfo As System.Windows.Forms.Label
+    Private WithEvents lblVersionInfo As System.Windows.Forms.Label
+    Private WithEvents lblCopyrightInfo As System.Windows.Forms.Label
+    Protected WithEvents lblCustomInfo As System.Windows.Forms.Label
+    Private WithEvents PicBar As System.Windows.Forms.PictureBox
+    Protected WithEvents btnOK As System.Windows.Forms.Button
+    Private WithEvents picLogo As System.Windows.Forms.PictureBox
+    Protected WithEvents lblAdditionalInfo As System.Windows.Forms.Label
+
+End Class
