@@ -115,10 +115,10 @@ Public Class Reader
         End Get
         Set(ByVal Value As String)
             Dim sLocation As String = Value.Trim
-            ' Keeps only the folder part of the path, without the trailing backslash, so
-            ' "C:\App\Prog.exe" becomes "C:\App". The value must contain a backslash, or
-            ' Substring gets a length of -1 and throws.
-            m_sLocation = sLocation.Substring(0, sLocation.LastIndexOf("\"))
+            ' Keeps only the folder part of the path, without the trailing separator, so
+            ' "C:\App\Prog.exe" becomes "C:\App" (and "/app/Prog.exe" "/app"). The value must
+            ' contain the platform's directory separator, or Substring gets a length of -1 and throws.
+            m_sLocation = sLocation.Substring(0, sLocation.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
 
         End Set
     End Property

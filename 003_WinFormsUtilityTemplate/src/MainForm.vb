@@ -145,6 +145,8 @@ Public Class MainForm
                 .SaveSettingInt(ksFormSettings, ksFormWidth, Me.Width)
                 .SaveSettingInt(ksFormSettings, ksFormHeight, Me.Height)
             End If
+
+            .SaveSettingsFile()
         End With
 
         appSettings = Nothing
