@@ -16,30 +16,32 @@ Friend Class Later
         m_timer.Start()
     End Sub
 
-    Friend Shared Sub Run(ByVal action As Action)
-        Dim once As New Later(action)
+    Friend Shared Function Run(ByVal action As Action) As Later
+        Return New Later(action)
+    End Function
+
+    Friend Sub Cancel()
+        m_timer.Dispose()
     End Sub
 
     Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs) Handles m_timer.Tick
-        m_timer.Dispose()
+        Cancel()
         m_action()
     End Sub
 End Class
 
 Friend Module UI
-    ''' <summary>Closes the message box that is up and returns its text.</summary>
-    Friend Function CloseMessageBox() As String
-        Dim box As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-        Dim text As Object = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
-        box.Close()
-        Return CStr(text)
-    End Function
-
-    ''' <summary>Clicks a button that shows a message box, and returns the box's text ("" when none came up).</summary>
-    Friend Function ClickForMessage(ByVal button As Button) As String
+    ''' <summary>Runs an action that may show a message box; closes the box and returns its text, or "".</summary>
+    Friend Function MessageFrom(ByVal action As Action) As String
         Dim text As String = ""
-        Later.Run(Sub() text = CloseMessageBox())
-        button.PerformClick()
+        Dim closer As Later = Later.Run(
+            Sub()
+                Dim box As Form = Application.OpenForms.Cast(Of Form).Last()
+                text = CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                box.Close()
+            End Sub)
+        action()
+        closer.Cancel()
         Return text
     End Function
 
