@@ -39,6 +39,34 @@ Public Class WriteXMLTests
         form.Close()
     End Sub
 
+    ' Write .NET DS and Write .NET RS read pubs.Authors from the SQL Server stand-in (stubs/sqlserver),
+    ' seeded with five authors, the first 172-32-1176 Johnson White.
+    <Fact> Public Sub WriteNetDSWritesTheAuthorsAsDataOnly()
+        Dim form As Form1 = Shown()
+        form.txtXMLDSWritePath.Text = "pubs-ds.xml"
+        Assert.Equal("Saved", MessageFrom(AddressOf form.btnWriteDS.PerformClick))
+        Assert.DoesNotContain("schema", File.ReadAllText("pubs-ds.xml"))
+
+        form.btnReadDS.PerformClick()
+        Dim auth As DataTable = CType(form.DataGrid1.DataSource, DataSet).Tables("Auth")
+        Assert.Equal(5, auth.Rows.Count)
+        Assert.Equal("172-32-1176|White|Johnson|true", String.Join("|", auth.Rows(0)("au_id"), auth.Rows(0)("au_lname"), auth.Rows(0)("au_fname"), auth.Rows(0)("contract")))
+        form.Close()
+    End Sub
+
+    <Fact> Public Sub WriteNetRSWritesTheAuthorsAsARecordsetOfPubs()
+        Dim form As Form1 = Shown()
+        form.txtXMLRSWritePath.Text = "pubs-rs.xml"
+        Assert.Equal("Saved", MessageFrom(AddressOf form.btnWriteRS.PerformClick))
+        Dim text As String = File.ReadAllText("pubs-rs.xml")
+        Assert.Contains("<s:AttributeType name=""au_id"" rs:number=""1"" rs:basecatalog=""pubs"" rs:basetable=""Authors"" rs:basecolumn=""au_id"" rs:keycolumn=""true"">", text)
+        Assert.Contains("dt:type=""boolean"" rs:maybenull=""false""", text)
+
+        form.btnReadRS.PerformClick()
+        Assert.Equal(5, CType(form.DataGrid1.DataSource, DataSet).Tables("Authors").Rows.Count)
+        form.Close()
+    End Sub
+
     <Fact> Public Sub ReadNetDSReadsTheDataFileAndClearGridEmptiesTheGrid()
         Dim ds As DataSet = Authors()
         ds.Tables(0).TableName = "Auth"
