@@ -51,13 +51,18 @@ Friend Module UI
     ''' what it saw in the domain's data, and every window is closed, which ends Main.
     ''' </summary>
     Friend Function RunProgram(ByVal exeName As String, ByVal script As CrossAppDomainDelegate) As AppDomain
-        Dim setup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory}
-        Dim domain As AppDomain = AppDomain.CreateDomain(exeName, Nothing, setup)
+        Dim domain As AppDomain = ProgramDomain(exeName)
         domain.SetData("script", script)
         domain.DoCallBack(AddressOf StartScriptLater)
-        domain.ExecuteAssembly(Path.Combine(setup.ApplicationBase, exeName))
+        domain.ExecuteAssembly(Path.Combine(domain.BaseDirectory, exeName))
         Assert.Null(domain.GetData("error"))
         Return domain
+    End Function
+
+    ''' <summary>An AppDomain with a program's folder and configuration file, as when it runs.</summary>
+    Friend Function ProgramDomain(ByVal exeName As String) As AppDomain
+        Dim setup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = exeName & ".config"}
+        Return AppDomain.CreateDomain(exeName, Nothing, setup)
     End Function
 
     Private Sub StartScriptLater()
