@@ -61,7 +61,6 @@ Friend Class Session
     Private ReadOnly m_client As TcpClient
     Private ReadOnly m_stream As NetworkStream
     Private m_db As SqliteConnection
-    Private m_database As String
     ' SET FMTONLY ON: column metadata only. SET NO_BROWSETABLE ON: with the base table and key columns.
     Private m_fmtOnly As Boolean
     Private m_browse As Boolean
@@ -92,6 +91,9 @@ Friend Class Session
             Loop
         Catch ex As IOException
             ' The client went away.
+        Catch ex As Exception
+            ' Anything else ends this connection, not the stand-in.
+            Console.Error.WriteLine(ex.ToString())
         Finally
             If m_db IsNot Nothing Then m_db.Close()
             m_client.Close()
@@ -161,18 +163,18 @@ Friend Class Session
 
     ' LOGIN7: only the database is read; it must exist.
     Private Sub Login(ByVal login As Byte(), ByVal tokens As Tokens)
-        m_database = Encoding.Unicode.GetString(login, BitConverter.ToUInt16(login, 68), BitConverter.ToUInt16(login, 70) * 2)
-        If m_database.Length = 0 Then m_database = "master"
-        Dim file As String = DatabaseFile(m_database)
+        Dim database As String = Encoding.Unicode.GetString(login, BitConverter.ToUInt16(login, 68), BitConverter.ToUInt16(login, 70) * 2)
+        If database.Length = 0 Then database = "master"
+        Dim file As String = DatabaseFile(database)
         If Not IO.File.Exists(file) Then
-            tokens.Failure("Cannot open database """ & m_database & """ requested by the login. The login failed.", 4060)
+            tokens.Failure("Cannot open database """ & database & """ requested by the login. The login failed.", 4060)
             tokens.Done(&HFD, DoneError, 0, 0)
             Return
         End If
         m_db = New SqliteConnection("Data Source=" & file & ";Default Timeout=10")
         m_db.Open()
 
-        tokens.EnvChange(1, UnicodeVarChar(m_database), UnicodeVarChar("master"))
+        tokens.EnvChange(1, UnicodeVarChar(database), UnicodeVarChar("master"))
         tokens.EnvChange(7, ByteVarChar(Collation), ByteVarChar(New Byte() {}))
         tokens.EnvChange(4, UnicodeVarChar(CStr(PacketSize)), UnicodeVarChar(CStr(PacketSize)))
         Dim ack As New Tokens
