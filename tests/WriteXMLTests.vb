@@ -92,4 +92,15 @@ Public Class WriteXMLTests
         Assert.Equal("Green", CType(form.DataGrid1.DataSource, DataSet).Tables("Auth").Rows(1)("au_lname"))
         form.Close()
     End Sub
+
+    <Fact> Public Sub ReadButtonsShowTheErrorOfAMissingFile()
+        Dim form As Form1 = Shown()
+        form.txtXMLReadPath.Text = "missing.xml"
+        form.txtXMLDSWritePath.Text = "missing.xml"
+        form.txtXMLRSWritePath.Text = "missing.xml"
+        For Each read As Button In {form.btnReadADORS, form.btnReadDS, form.btnReadRS}
+            Assert.Contains("FileNotFoundException", MessageFrom(AddressOf read.PerformClick))
+        Next
+        form.Close()
+    End Sub
 End Class

@@ -26,19 +26,20 @@ Public Class Form1
     Private Sub btnRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadADORS.Click
         Dim ds As System.Data.DataSet
 
-        Dim fStream As System.IO.FileStream = New System.IO.FileStream(txtXMLReadPath.Text, System.IO.FileMode.Open)
+        Dim fStream As System.IO.FileStream = Nothing
 
         ds = New DataSet()
 
 
         Try
+            fStream = New System.IO.FileStream(txtXMLReadPath.Text, System.IO.FileMode.Open)
             ds.ReadXml(fStream)
             DataGrid1.DataSource = ds
             DataGrid1.DataMember = "Auth"
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "Oops!")
         Finally
-            fStream.Close()
+            If Not fStream Is Nothing Then fStream.Close()
         End Try
 
     End Sub
@@ -99,18 +100,19 @@ Public Class Form1
     Private Sub btnReadDS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadDS.Click
         Dim ds As System.Data.DataSet
 
-        Dim fStream As System.IO.FileStream = New System.IO.FileStream(txtXMLDSWritePath.Text, System.IO.FileMode.Open)
+        Dim fStream As System.IO.FileStream = Nothing
 
         ds = New DataSet()
 
         Try
+            fStream = New System.IO.FileStream(txtXMLDSWritePath.Text, System.IO.FileMode.Open)
             ds.ReadXml(fStream)
             DataGrid1.DataSource = ds
             DataGrid1.DataMember = "Auth"
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally
-            fStream.Close()
+            If Not fStream Is Nothing Then fStream.Close()
         End Try
 
     End Sub
@@ -118,11 +120,12 @@ Public Class Form1
     Private Sub btnReadRS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadRS.Click
         Dim ds As System.Data.DataSet
 
-        Dim fStream As System.IO.FileStream = New System.IO.FileStream(txtXMLRSWritePath.Text, System.IO.FileMode.Open)
+        Dim fStream As System.IO.FileStream = Nothing
 
         ds = New DataSet()
 
         Try
+            fStream = New System.IO.FileStream(txtXMLRSWritePath.Text, System.IO.FileMode.Open)
             ds.ReadXml(fStream)
             DataGrid1.DataSource = ds
             ' This reads the converted file, so the member is "Authors", not "Auth".
@@ -130,7 +133,7 @@ Public Class Form1
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally
-            fStream.Close()
+            If Not fStream Is Nothing Then fStream.Close()
         End Try
 
     End Sub
