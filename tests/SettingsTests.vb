@@ -73,4 +73,40 @@ Public Class SettingsTests
         s.SaveSettingsFile()
         Assert.Equal("<ApplicationSettings />", File.ReadAllText("settings/app.xml"))
     End Sub
+
+    ''' <summary>
+    ''' Settings in isolated storage, under the name that AppSettings makes less its leading "\\",
+    ''' which MONO_IOMAP=all would turn into a rooted path that isolated storage refuses.
+    ''' </summary>
+    Private Class IsoSettings
+        Inherits AppSettings
+
+        Public Sub New(ByVal name As String)
+            MyBase.New(True, "App", name)
+        End Sub
+
+        Protected Overrides Function _MakeXMLFilespec(ByVal FileName As String) As String
+            Return MyBase._MakeXMLFilespec(FileName).TrimStart("\"c)
+        End Function
+    End Class
+
+    Private Shared Sub RewriteAnUnreadableIsolatedFile()
+        Dim name As String = Guid.NewGuid().ToString("N") & ".xml"
+        Dim first As New IsoSettings(name)
+        first.SaveSettingStr("A", "k", "old")
+        first.SaveSettingsFile()
+        Dim stored As String = Directory.GetFiles(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ".isolated-storage"), name, SearchOption.AllDirectories).Single()
+        File.WriteAllText(stored, "<ApplicationSettings><Section Name=""A"">")
+
+        Dim s As New IsoSettings(name)
+        s.SaveSettingStr("A", "k", "new")
+        s.SaveSettingsFile()
+        AppDomain.CurrentDomain.SetData("read", New IsoSettings(name).GetSettingStr("A", "k", "none"))
+        File.Delete(stored)
+    End Sub
+
+    ''' <summary>In WinFormsUtilityTemplate, the program whose details AppSettings reads as it makes the file's name.</summary>
+    <Fact> Public Sub AnIsolatedStorageFileThatFailsToLoadIsWrittenAfresh()
+        Assert.Equal("new", RunProgram("WinFormsUtilityTemplate.exe", AddressOf RewriteAnUnreadableIsolatedFile).GetData("read"))
+    End Sub
 End Class

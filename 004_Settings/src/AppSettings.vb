@@ -292,18 +292,24 @@ Public Class AppSettings
                 mXmlDocument = New XmlDocument
                 ' This stops the load from fetching external DTDs or entities named in the file.
                 mXmlDocument.XmlResolver = Nothing
-                mXmlDocument.Load(mSettingsStream)
-                ' The stream is closed and cleared after every load, so the next load or save
-                ' opens a fresh one.
-                mSettingsStream.Close()
-                mSettingsStream = Nothing
+                Try
+                    mXmlDocument.Load(mSettingsStream)
+                Finally
+                    ' The stream is closed and cleared after every load, failed or not, so the next
+                    ' load or save opens a fresh one.
+                    If Not mSettingsStream Is Nothing Then mSettingsStream.Close()
+                    mSettingsStream = Nothing
+                End Try
             Else
                 Dim streader As XmlTextReader
                 streader = New XmlTextReader(XMLFileName)
                 streader.XmlResolver = Nothing
                 mXmlDocument = New XmlDocument
-                mXmlDocument.Load(streader)
-                streader.Close()
+                Try
+                    mXmlDocument.Load(streader)
+                Finally
+                    streader.Close()
+                End Try
                 streader = Nothing
             End If
         Catch ex As Exception
@@ -416,9 +422,13 @@ Public Class AppSettings
                         ' replaces the old contents.
                         mSettingsStream = _CreateSettingsStream(XMLFileName)
                     End If
-                    mXmlDocument.Save(mSettingsStream)
-                    mSettingsStream.Close()
-                    mSettingsStream = Nothing
+                    Try
+                        mXmlDocument.Save(mSettingsStream)
+                    Finally
+                        ' Cleared even when the write fails, so the next save creates the file afresh.
+                        If Not mSettingsStream Is Nothing Then mSettingsStream.Close()
+                        mSettingsStream = Nothing
+                    End Try
                     ' The dirty flag is cleared only after Save returns. A failed write leaves it
                     ' set, so a later SaveSettingsFile tries again.
                     mIsDirty = False
