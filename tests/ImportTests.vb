@@ -14,14 +14,16 @@ Public Class ImportTests
 
     Private Shared Sub StartImport()
         Dim import As New DBCore.Import
-        import.Start(CStr(AppDomain.CurrentDomain.GetData("file")))
+        AppDomain.CurrentDomain.SetData("imported", import.Start(CStr(AppDomain.CurrentDomain.GetData("file"))))
     End Sub
 
-    Private Shared Sub ImportInTestApp(ByVal file As String)
-        Dim domain As AppDomain = ProgramDomain("TestApp.exe")
+    ''' <summary>Imports the file in a domain with the configuration of the program named (TestApp's); True when Start reports success.</summary>
+    Private Shared Function ImportInTestApp(ByVal file As String, Optional ByVal program As String = "TestApp.exe") As Boolean
+        Dim domain As AppDomain = ProgramDomain(program)
         domain.SetData("file", Path.GetFullPath(file))
         domain.DoCallBack(AddressOf StartImport)
-    End Sub
+        Return CBool(domain.GetData("imported"))
+    End Function
 
     Private Shared Sub NewFileInG()
         TestApp.TestApp.OnCreated(Nothing, New FileSystemEventArgs(WatcherChangeTypes.Created, "G:\", "new.xml"))
@@ -47,7 +49,7 @@ Public Class ImportTests
     <Fact> Public Sub StartImportsTheEmployeesOfTheFile()
         Dim first As String = Unique(), second As String = Unique()
         WriteRows("employees.xml", "<LastName>" & first & "</LastName><FirstName>Ann</FirstName>", "<LastName>" & second & "</LastName><FirstName>Bob</FirstName>")
-        ImportInTestApp("employees.xml")
+        Assert.True(ImportInTestApp("employees.xml"))
 
         Assert.Equal(1, Employees("LastName = @value", first))
         Assert.Equal(1, Employees("LastName = @value AND FirstName = 'Bob'", second))
@@ -60,7 +62,7 @@ Public Class ImportTests
     <Fact> Public Sub AFileWithAColumnEmployeesLacksLeavesTheTableAndLogsTheError()
         Dim first As String = Unique()
         WriteRows("surnames.xml", "<Surname>Smith</Surname><FirstName>" & first & "</FirstName>")
-        ImportInTestApp("surnames.xml")
+        Assert.False(ImportInTestApp("surnames.xml"))
 
         Assert.Equal(0, Employees("FirstName = @value", first))
         Assert.Contains("T_Import: Missing the DataColumn 'LastName' in the DataTable 'Table' for the SourceColumn 'LastName'.", File.ReadAllText("C:/Import.log"))
@@ -72,5 +74,12 @@ Public Class ImportTests
         ProgramDomain("TestApp.exe").DoCallBack(AddressOf NewFileInG)
         Assert.Contains("T_Import: Begin to manage G:\new.xml file.", File.ReadAllText("C:/Import.log"))
         Assert.Equal(1, Employees("LastName = @value", last))
+    End Sub
+
+    <Fact> Public Sub TheDatabaseIsTheOneThatTheConfigurationNames()
+        File.WriteAllText("Elsewhere.exe.config", File.ReadAllText("TestApp.exe.config").Replace("database=Northwind", "database=Elsewhere"))
+        WriteRows("elsewhere.xml", "<LastName>" & Unique() & "</LastName><FirstName>Di</FirstName>")
+        Assert.False(ImportInTestApp("elsewhere.xml", "Elsewhere.exe"))
+        Assert.Contains("T_Import: Cannot open database ""Elsewhere""", File.ReadAllText("C:/Import.log"))
     End Sub
 End Class

@@ -6,6 +6,7 @@ Public Class Import
     Private m_dbConn As SqlConnection
     Private m_ds As DataSet
     Private m_da As SqlDataAdapter
+    Private m_bImported As Boolean
 
     Private m_ts As New TraceSwitch("ImportTS", "DBCore.Import class switch")
 
@@ -15,10 +16,12 @@ Public Class Import
             Dim l_objTw As New TextWriterTraceListener("C:\Import.log")
 
             ' The default listener should be removed in a real application.
+            Trace.Listeners(0).Close()
             Trace.Listeners.RemoveAt(0)
             Trace.Listeners.Add(l_objTw)
 
-            m_dbConn = New SqlConnection("server=.;database=Northwind;user=sa;pwd=")
+            ' The connection string is the setting "Northwind" of the program's configuration file.
+            m_dbConn = New SqlConnection(System.Configuration.ConfigurationManager.ConnectionStrings("Northwind").ConnectionString)
 
             m_da = New SqlDataAdapter("SELECT LastName, FirstName FROM Employees", m_dbConn)
             ' The builder supplies the INSERT, UPDATE and DELETE commands that Update needs.
@@ -38,7 +41,8 @@ Public Class Import
 
     End Sub ' New
 
-    Public Sub Start(ByVal strFullPath As String)
+    ''' <summary>Imports the file on a worker thread and waits for it: False when the import failed (the log tells why).</summary>
+    Public Function Start(ByVal strFullPath As String) As Boolean
         ' ThreadStart takes no argument, so the file path travels to the worker in the
         ' thread's Name.
         Dim l_mthImpt As Thread = New Thread(AddressOf T_Import)
@@ -59,7 +63,8 @@ Public Class Import
 
         ' This runs only after the worker has ended, so its last messages reach the log.
         Trace.Close()
-    End Sub
+        Return m_bImported
+    End Function
 
     Private Sub T_Import()
         Try
@@ -68,6 +73,7 @@ Public Class Import
             m_ds.ReadXml(Thread.CurrentThread.Name)
             ' Rows loaded by ReadXml are marked as added, so Update sends them as INSERTs.
             m_da.Update(m_ds)
+            m_bImported = True
 
             Trace.WriteLineIf(m_ts.TraceInfo, Date.Now() & " - T_Import: Import thread has added records successfully.")
 
