@@ -82,4 +82,21 @@ Public Class ImportTests
         Assert.False(ImportInTestApp("elsewhere.xml", "Elsewhere.exe"))
         Assert.Contains("T_Import: Cannot open database ""Elsewhere""", File.ReadAllText("C:/Import.log"))
     End Sub
+
+    ''' <summary>
+    ''' TestApp as its user starts it (README), but with Mono's polling watcher (MONO_MANAGED_WATCHER),
+    ''' whose WaitForChanged returns before the handler has run: Main still ends only after the import.
+    ''' </summary>
+    <Fact> Public Sub TestAppEndsAfterTheImportOfTheFirstFile()
+        Process.Start("bash", "-c ""rm -rf testapp && mkdir -p testapp/C: 'testapp/G:\' && ln -s 'G:\' testapp/G:""").WaitForExit()
+        Dim folder As String = Path.GetFullPath("testapp")
+        Dim start As New ProcessStartInfo("mono", Path.GetFullPath("TestApp.exe")) With {.WorkingDirectory = folder, .UseShellExecute = False}
+        start.EnvironmentVariables("MONO_MANAGED_WATCHER") = "1"
+        Using testApp As Process = Process.Start(start)
+            Threading.Thread.Sleep(3000)
+            WriteRows(folder & "/G:\first.xml", "<LastName>" & Unique() & "</LastName><FirstName>Ed</FirstName>")
+            Assert.True(testApp.WaitForExit(20000))
+        End Using
+        Assert.Contains("Start: Thread Import has finished its job.", File.ReadAllText(folder & "/C:/Import.log"))
+    End Sub
 End Class
