@@ -281,6 +281,7 @@ Partial Public Class AboutBox
         Try
             Dim rk As RegistryKey = baseRegistryKey.OpenSubKey(KeyName)
             KeyVal = CStr(rk.GetValue(SubKeyRef, String.Empty))
+            rk.Close()
         Catch ex As Exception
             Console.WriteLine("GetKeyValue - Error: " & ex.Message.ToString())
         End Try

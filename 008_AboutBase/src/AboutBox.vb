@@ -269,7 +269,8 @@ Public Class AboutBox
             subKey = rk.OpenSubKey(KeyName)
 
             ' Get a specific key
-            KeyVal = CStr(subKey.GetValue(SubKeyRef, Chr(0)))
+            KeyVal = CStr(subKey.GetValue(SubKeyRef, String.Empty))
+            subKey.Close()
 
         Catch ex As Exception
             Console.WriteLine("GetKeyValue - Error: " & ex.Message.ToString)
