@@ -7,19 +7,19 @@ Module TestApp
     Private m_imported As New Threading.ManualResetEvent(False)
 
     Sub Main()
-        Dim test = New System.IO.FileSystemWatcher("G:\")
-        AddHandler test.Created, AddressOf OnCreated
-        test.EnableRaisingEvents = True
-        test.Filter = "*.xml"
-        test.IncludeSubdirectories = True
+        Dim watcher = New System.IO.FileSystemWatcher("G:\")
+        AddHandler watcher.Created, AddressOf OnCreated
+        watcher.EnableRaisingEvents = True
+        watcher.Filter = "*.xml"
+        watcher.IncludeSubdirectories = True
         ' Blocks until one matching file is created and imported, then Main returns and the tool exits.
-        test.WaitForChanged(IO.WatcherChangeTypes.Created)
+        watcher.WaitForChanged(IO.WatcherChangeTypes.Created)
         m_imported.WaitOne()
     End Sub
 
     Sub OnCreated(ByVal o As Object, ByVal e As IO.FileSystemEventArgs)
-        Dim count = New DBCore.Import
-        count.Start(e.FullPath)
+        Dim import = New DBCore.Import
+        import.Start(e.FullPath)
         m_imported.Set()
     End Sub
 
