@@ -12,7 +12,7 @@ Module WebServiceMapping
         Dim odaproducts As New OleDbDataAdapter("SELECT ID_PRODUCT, NAME, DESCRIPTION, PRICE, QUANTITY FROM T_PRODUCTS", "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=E:\Norlator\VSM\Mapping\ws.mdb")
 
         ' The builder derives the insert command Update needs from the SELECT above.
-        Dim catBuilder As OleDbCommandBuilder = New OleDbCommandBuilder(odaproducts)
+        Dim cmdBuilder As OleDbCommandBuilder = New OleDbCommandBuilder(odaproducts)
 
         ' Set a missing Schema Action and Mapping Action flags
 
